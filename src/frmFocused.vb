@@ -108,7 +108,7 @@ Public Class frmFocused
                         strW = rdm.Next(10, 99) & frmMain.strPSep & strW
                         ' Line layout is name, encrypted text and encrypted VersionDate2,
                         ' separated by tabs. The name stays unencrypted.
-                        sw.WriteLine(dgvList.Rows(intLoop - 1).Cells(0).Value & vbTab & clsCriptDes3.CryptDesStrs(strW, True, "KEY_HERE") & vbTab & clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, "KEY_HERE"))
+                        sw.WriteLine(dgvList.Rows(intLoop - 1).Cells(0).Value & vbTab & clsCriptDes3.CryptDesStrs(strW, True, "YOUR_CRYPT_KEY") & vbTab & clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, "YOUR_CRYPT_KEY"))
                     End If
                 Next intLoop
                 sw.Close()

@@ -14,7 +14,7 @@ Public Class frmLicense
             ' The text must equal Licensekey1 & Licensekey2 exactly. Case and spaces count.
             If Me.txtLicense.Text = Licensekey1 & Licensekey2 Then
                 ' Stored as "***" followed by the encrypted key.
-                Dim s1 As String = "***" & clsCriptDes3.CryptDesStrs(Me.txtLicense.Text, True, "KEY_HERE")
+                Dim s1 As String = "***" & clsCriptDes3.CryptDesStrs(Me.txtLicense.Text, True, "CRYPT_KEY_PLACEHOLDER")
                 Dim sw As System.IO.StreamWriter = Nothing
                 Try
                     ' Overwrites License.dat in Shift-JIS.

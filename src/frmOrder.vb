@@ -65,7 +65,7 @@ Public Class frmOrder
                 For intIdx As Integer = 1 To lstOrder2.Items.Count
                     stWriter.WriteLine("" & _
                         lstOrder2.Items(intIdx - 1).ToString() & vbTab & _
-                        clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, "20050530"))
+                        clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, "YOUR_CRYPT_KEY"))
                 Next
             Catch ex As Exception
             Finally

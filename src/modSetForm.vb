@@ -78,7 +78,7 @@ Module modSetForm
     Private Delegate Function D_EnumChildWindowsProc(ByVal hWnd As Integer, ByVal lParam As Integer) As Integer
     Private Declare Function GetClassName Lib "user32.dll" Alias "GetClassNameA" (ByVal hWnd As Integer, ByVal lpClassName As Byte(), ByVal nMaxCount As Integer) As Integer
     Private Declare Function RegisterWindowMessage Lib "user32.dll" Alias "RegisterWindowMessageA" (ByVal lpString As String) As Integer
-    Private Declare Function ObjectFromLresult Lib "oleacc.dll" (ByVal lResult As Integer, ByRef riid As System.Guid, ByVal wParam As Integer, <MarshalAsAttribute(UnmanagedType.Interface)> ByRef ppvObject As Object) As Integer
+    Private Declare Function ObjectFromLresult Lib "oleacc.dll" (ByVal lResult As Integer, ByRef riid As System.Guid, ByVal wParam As Integer, <MarshalAsAttribute(UnmanagedType.Interface), Out()> ByRef ppvObject As Object) As Integer
     Private Declare Function SendMessageTimeout Lib "user32.dll" Alias "SendMessageTimeoutA" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer, ByVal fuFlags As Integer, ByVal uTimeout As Integer, ByRef lpdwResult As Integer) As Integer
     Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Byte()) As Integer
     Private Declare Function IsWindowVisible Lib "user32.dll" (ByVal hwnd As Integer) As Integer
@@ -546,6 +546,112 @@ Module modSetForm
         Return 1
 
     End Function
+
+    Private spSaveDoc As IHTMLDocument2
+
+    ''' <summary>
+    ''' Reads the front IE page (the first visible IeFrame window, in EnumWindows order, whose
+    ''' Internet Explorer_Server child gives its document) and its frames: one String(19) for each
+    ''' input (but hidden, image, button, submit and reset), textarea and select, in the layout
+    ''' that SetWebFormVal and frmMain.ReadFormData read. No page gives an empty collection.
+    ''' </summary>
+    Public Function GetWebFormValue() As Collection
+
+        Dim strModule As String
+        Dim strProc As String
+        Dim Stack As New StackTrace(False)
+        strModule = Stack.GetFrame(0).GetMethod().ReflectedType.FullName
+        strProc = Stack.GetFrame(0).GetMethod().Name
+
+        Dim colList As New Collection
+        Try
+            spSaveDoc = Nothing
+            EnumWindows(AddressOf EnumSaveWindowsProc, 0)
+            If spSaveDoc Is Nothing Then Return colList
+
+            Dim strUrl As String = spSaveDoc.url.ToString
+            Dim strTtl As String = spSaveDoc.title.ToString
+            ' An untitled page is saved under its directory URL, as EnumChildWindowsProc matches it.
+            If strTtl = "" Then
+                strTtl = strUrl.Replace("\", "/")
+                If strTtl.IndexOf("?") > 0 Then strTtl = strTtl.Substring(0, strTtl.IndexOf("?"))
+                If strTtl.LastIndexOf("/") > 0 Then strTtl = strTtl.Substring(0, strTtl.LastIndexOf("/") + 1)
+            End If
+            Call GetWebFormAll(colList, spSaveDoc, strUrl, strTtl, Now.ToString("yyyyMMddHHmmss"))
+            spSaveDoc.close()
+            spSaveDoc = Nothing
+        Catch ex As Exception
+            SystemError(strModule & "." & strProc, ex, False)
+        End Try
+        Return colList
+
+    End Function
+
+    Private Function EnumSaveWindowsProc(ByVal hWnd As Integer, ByVal lParam As Integer) As Integer
+
+        Dim Byt(255) As Byte
+        GetClassName(hWnd, Byt, 255)
+        If Not IsWindowVisible(hWnd) = 0 AndAlso Array.IndexOf(clsEnv.Fields.IeFrame, StripNulls(Byt)) >= 0 Then
+            EnumChildWindows(hWnd, AddressOf EnumSaveChildProc, hWnd)
+        End If
+        Return If(spSaveDoc Is Nothing, 1, 0)
+
+    End Function
+
+    Private Function EnumSaveChildProc(ByVal hWnd As Integer, ByVal lParam As Integer) As Integer
+
+        Dim Byt(255) As Byte
+        Dim lngResult As Integer
+        GetClassName(hWnd, Byt, 255)
+        If StripNulls(Byt).ToLower = "internet explorer_server" Then
+            SendMessageTimeout(hWnd, RegisterWindowMessage("WM_HTML_GETOBJECT"), 0, 0, SMTO_ABORTIFHUNG, 1000, lngResult)
+            If lngResult <> 0 Then
+                ObjectFromLresult(lngResult, New System.Guid("626FC520-A41E-11CF-A731-00A0C9082637"), 0, spSaveDoc)
+            End If
+        End If
+        Return If(spSaveDoc Is Nothing, 1, 0)
+
+    End Function
+
+    ''' <summary>
+    ''' Adds the fields of spDoc, then of its frames, all under the top page's title and URL.
+    ''' </summary>
+    Private Sub GetWebFormAll(ByVal colList As Collection, ByVal spDoc As IHTMLDocument2, ByVal strUrl As String, _
+        ByVal strTtl As String, ByVal strTime As String)
+
+        For intHtml As Integer = 0 To spDoc.all.length - 1
+            Dim spElem As Object = spDoc.all.item(intHtml)
+            Dim stTagName As String = spElem.tagName.ToString.ToLower
+            Dim strType As String = ""
+            If stTagName = "input" Then strType = spElem.type.ToString.ToLower
+            If (stTagName = "input" AndAlso Array.IndexOf(New String() {"hidden", "image", "button", "submit", "reset"}, strType) < 0) _
+                Or stTagName = "textarea" Or stTagName = "select" Then
+                Dim param(19) As String
+                Dim frmForm As Object = spElem.form
+                param(0) = strTtl
+                param(1) = strUrl
+                If Not frmForm Is Nothing Then param(2) = If(frmForm.name = "", frmForm.id, frmForm.name)
+                param(3) = stTagName
+                param(4) = strType
+                param(5) = If(spElem.name = "", spElem.id, spElem.name)
+                param(6) = spElem.value
+                If strType = "radio" Or strType = "checkbox" Then param(7) = spElem.checked
+                param(10) = strTtl
+                param(19) = strTime
+                colList.Add(param)
+            End If
+        Next intHtml
+
+        Dim objFrame As Object = spDoc.frames
+        For j As Integer = 0 To objFrame.length - 1
+            Try
+                Call GetWebFormAll(colList, objFrame.item(j).document, strUrl, strTtl, strTime)
+            Catch ex As Exception
+                '何もしない
+            End Try
+        Next j
+
+    End Sub
 
     ''' <summary>
     ''' First pass requires the stored form name to match, and the second ignores it for fields not

@@ -1,0 +1,6 @@
+''' <summary>
+''' The grid of frmFocused: a plain DataGridView.
+''' </summary>
+Public Class clsDataGridView
+    Inherits DataGridView
+End Class

@@ -1,0 +1,117 @@
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program as its user does: clsMain.Main on a UI thread of its own, while the test's
+''' script, on another thread, waits for the program's forms and clicks them.
+''' </summary>
+Friend Class Ui
+
+    Friend Shared ReadOnly AppPath As String = clsMain.AppPath
+    Private ctl As Control
+
+    ''' <summary>
+    ''' Clears what the program keeps beside itself and in its Shared fields, as before a first start.
+    ''' </summary>
+    Friend Shared Sub Reset()
+        clsUtil.DeleteDirectory(AppPath & "Env")
+        clsUtil.DeleteDirectory(AppPath & "Dat")
+        File.Delete(AppPath & "License.dat")
+        File.Delete(AppPath & "WebFormInput.log")
+        clsEnv.Fields = New clsEnv.clsEnvF
+        clsEnv.PassCheckOk = False
+        clsLicense.Licensekey = ""
+        modSetForm.strPswUrlBak = ""
+        Environment.SetEnvironmentVariable("IE_PAGES", "")
+    End Sub
+
+    ''' <summary>
+    ''' Starts the program, with the trial started the product's way (SetLicEva) unless trial is
+    ''' False, runs script, and ends the program if the script did not.
+    ''' </summary>
+    Friend Shared Sub Run(ByVal script As Action(Of Ui), Optional ByVal trial As Boolean = True)
+        Dim u As New Ui
+        Dim err As Exception = Nothing
+        If trial Then clsLicense.SetLicEva()
+        Dim t As New Thread(Sub()
+                                u.ctl = New Control
+                                u.ctl.CreateControl()
+                                Dim drv As New Thread(Sub()
+                                                          Try
+                                                              script(u)
+                                                          Catch ex As Exception
+                                                              err = ex
+                                                          End Try
+                                                          u.Post(Sub() Application.Exit())
+                                                      End Sub)
+                                drv.Start()
+                                clsMain.Main()
+                                While drv.IsAlive
+                                    Application.DoEvents()
+                                    Thread.Sleep(20)
+                                End While
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Assert.True(t.Join(180000), "the program did not end")
+        If err IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
+    End Sub
+
+    Friend Sub Post(ByVal a As Action)
+        ctl.BeginInvoke(a)
+    End Sub
+
+    Friend Function Eval(Of T)(ByVal f As Func(Of T)) As T
+        Return CType(ctl.Invoke(f), T)
+    End Function
+
+    Friend Sub WaitFor(ByVal what As String, ByVal pred As Func(Of Boolean))
+        Dim limit As Date = Now.AddSeconds(30)
+        Do Until Eval(pred)
+            If Now > limit Then Throw New TimeoutException("waited for " & what)
+            Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>The program's main form, once it has started and hidden itself in the tray.</summary>
+    Friend Function Main() As frmMain
+        Dim f As frmMain = Eval(Function() Global.WebFormInput.My.MyProject.Forms.frmMain)
+        WaitFor("the start", Function() Not f.Visible)
+        Return f
+    End Function
+
+    ''' <summary>Waits for a modal dialog of type T, or a message box whose text holds text.</summary>
+    Friend Function Dialog(Of T As Form)(Optional ByVal text As String = Nothing) As T
+        Dim found As T = Nothing
+        WaitFor(If(text, GetType(T).Name), Function()
+                                                found = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso (text Is Nothing OrElse ShownText(f).Contains(text)))
+                                                Return found IsNot Nothing
+                                            End Function)
+        Return found
+    End Function
+
+    ''' <summary>
+    ''' Answers the message box whose text holds text with its button, and waits for it to close.
+    ''' </summary>
+    Friend Sub Answer(ByVal text As String, ByVal button As String)
+        Dim f As Form = Dialog(Of Form)(text)
+        Post(Sub() f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = button).PerformClick())
+        Closed(f)
+    End Sub
+
+    Friend Sub Closed(ByVal f As Form)
+        WaitFor("the close of " & f.Text, Function() Not f.Visible)
+    End Sub
+
+    Private Shared Function ShownText(ByVal f As Form) As String
+        ' A message box keeps its text in a field of its own.
+        Return f.Text & String.Concat(f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+            .Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
+    End Function
+
+    Friend Shared Function Log() As String
+        Return File.ReadAllText(AppPath & "WebFormInput.log")
+    End Function
+
+End Class
