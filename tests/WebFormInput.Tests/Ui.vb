@@ -8,7 +8,16 @@ Imports System.Threading
 ''' </summary>
 Friend Class Ui
 
-    Friend Shared ReadOnly AppPath As String = clsMain.AppPath
+    Friend Shared ReadOnly AppPath As String
+
+    Shared Sub New()
+        ' xunit's test domain names its base folder without the closing separator that the program,
+        ' started as an exe, finds there.
+        Dim setup As AppDomainSetup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(AppDomain.CurrentDomain)
+        If Not setup.ApplicationBase.EndsWith("/") Then setup.ApplicationBase &= "/"
+        clsMain.AppPath = AppDomain.CurrentDomain.BaseDirectory
+        AppPath = clsMain.AppPath
+    End Sub
     Private ctl As Control
 
     ''' <summary>
@@ -34,19 +43,26 @@ Friend Class Ui
         Dim u As New Ui
         Dim err As Exception = Nothing
         If trial Then clsLicense.SetLicEva()
+        Dim mainDone As Boolean = False
         Dim t As New Thread(Sub()
                                 u.ctl = New Control
-                                u.ctl.CreateControl()
+                                Dim h As IntPtr = u.ctl.Handle
                                 Dim drv As New Thread(Sub()
                                                           Try
                                                               script(u)
                                                           Catch ex As Exception
                                                               err = ex
                                                           End Try
-                                                          u.Post(Sub() Application.Exit())
+                                                          ' Ends the program: its open dialogs first.
+                                                          Dim limit As Date = Now.AddSeconds(20)
+                                                          Do Until mainDone Or Now > limit
+                                                              u.Post(AddressOf CloseTop)
+                                                              Thread.Sleep(300)
+                                                          Loop
                                                       End Sub)
                                 drv.Start()
                                 clsMain.Main()
+                                mainDone = True
                                 While drv.IsAlive
                                     Application.DoEvents()
                                     Thread.Sleep(20)
@@ -54,8 +70,18 @@ Friend Class Ui
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        Assert.True(t.Join(180000), "the program did not end")
+        Dim ended As Boolean = t.Join(60000)
         If err IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
+        Assert.True(ended, "the program did not end")
+    End Sub
+
+    Private Shared Sub CloseTop()
+        Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
+        If f IsNot Nothing Then
+            f.DialogResult = DialogResult.Cancel
+        Else
+            Global.WebFormInput.My.MyProject.Forms.frmMain.Close()
+        End If
     End Sub
 
     Friend Sub Post(ByVal a As Action)
@@ -66,13 +92,25 @@ Friend Class Ui
         Return CType(ctl.Invoke(f), T)
     End Function
 
+    ''' <summary>
+    ''' Polls pred from the script's thread: an Invoke into the program while it pumps its own
+    ''' messages (Application.DoEvents) would keep Mono's message loop from ever ending.
+    ''' </summary>
     Friend Sub WaitFor(ByVal what As String, ByVal pred As Func(Of Boolean))
         Dim limit As Date = Now.AddSeconds(30)
-        Do Until Eval(pred)
+        Do Until Holds(pred)
             If Now > limit Then Throw New TimeoutException("waited for " & what)
             Thread.Sleep(50)
         Loop
     End Sub
+
+    Private Shared Function Holds(ByVal pred As Func(Of Boolean)) As Boolean
+        Try
+            Return pred()
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
     ''' <summary>The program's main form, once it has started and hidden itself in the tray.</summary>
     Friend Function Main() As frmMain
