@@ -96,8 +96,7 @@ Public Class clsUtil
             j = False
             s = False
             ' Rebuilds the arguments: quoted spans are copied as they are, each unquoted word is
-            ' wrapped in <"...">, and runs of spaces shrink to one. Example: a "b c" becomes <"a">
-            ' "b c".
+            ' wrapped in quotes, and runs of spaces shrink to one. Example: a "b c" becomes "a" "b c".
             For i = 0 To paraonly.Length - 1
                 str = paraonly.Substring(i, 1)
                 If str = """" Then '########################## 処理追加
@@ -113,14 +112,14 @@ Public Class clsUtil
                     If i = 0 Or (i - 1 > 0 AndAlso (
                                        paraonly.Substring(i - 1, 1) = " " Or
                                        paraonly.Substring(i - 1, 1) = """")) Then
-                        paraAdd += "<"""
+                        paraAdd += """"
                     End If
                     paraAdd += str
                     If (i + 1 < paraonly.Length - 1 AndAlso
                         (paraonly.Substring(i + 1, 1) = " " Or
                          paraonly.Substring(i + 1, 1) = """")) _
                       Or i = paraonly.Length - 1 Then
-                        paraAdd += """>"
+                        paraAdd += """"
                     End If
                 ElseIf paraAdd.Length > 0 AndAlso paraAdd.Substring(paraAdd.Length - 1, 1) <> " " Then
                     paraAdd += " "

@@ -88,6 +88,15 @@ Friend Class Ui
         ctl.BeginInvoke(a)
     End Sub
 
+    ''' <summary>
+    ''' Clicks an item of a drop-down menu: the menu raises ItemClicked, as on a mouse click (Mono's
+    ''' PerformClick raises only the item's Click).
+    ''' </summary>
+    Friend Sub ClickItem(ByVal menu As ToolStrip, ByVal index As Integer)
+        Post(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                 .Invoke(menu, {New ToolStripItemClickedEventArgs(menu.Items(index))}))
+    End Sub
+
     Friend Function Eval(Of T)(ByVal f As Func(Of T)) As T
         Return CType(ctl.Invoke(f), T)
     End Function
@@ -138,6 +147,16 @@ Friend Class Ui
         Closed(f)
     End Sub
 
+    ''' <summary>Fills frmPasswd's fields and presses OK.</summary>
+    Friend Sub Password(ByVal pw1 As String, Optional ByVal pw2 As String = Nothing)
+        Dim f As frmPasswd = Dialog(Of frmPasswd)()
+        Post(Sub()
+                 f.txtPasswd1.Text = pw1
+                 If pw2 IsNot Nothing Then f.txtPasswd2.Text = pw2
+                 f.btnOK.PerformClick()
+             End Sub)
+    End Sub
+
     Friend Sub Closed(ByVal f As Form)
         WaitFor("the close of " & f.Text, Function() Not f.Visible)
     End Sub
@@ -146,6 +165,32 @@ Friend Class Ui
         ' A message box keeps its text in a field of its own.
         Return f.Text & String.Concat(f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
             .Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
+    End Function
+
+    Friend Const KEY As String = "YOUR_CRYPT_KEY"
+
+    ''' <summary>
+    ''' Writes a saved form as the program keeps it: a data file named stamp holding one field (the
+    ''' text input "user" of form "f1"), and its line in Dat\Site.lst. Call between Reset and Run.
+    ''' </summary>
+    Friend Shared Sub WriteSavedForm(ByVal stamp As String, ByVal name As String, ByVal url As String, ByVal value As String)
+        Directory.CreateDirectory(AppPath & "Dat")
+        Dim f(19) As String
+        f(0) = "Sign up"
+        f(1) = url
+        f(2) = "f1"
+        f(3) = "input"
+        f(4) = "text"
+        f(5) = "user"
+        f(6) = clsCriptDes3.CryptDesStrs("10" & Chr(2) & Chr(3) & value, True, KEY)
+        f(10) = name
+        f(19) = stamp
+        File.WriteAllText(AppPath & "Dat/" & stamp, String.Join(vbTab, f) & vbCrLf)
+        File.AppendAllText(AppPath & "Dat/Site.lst", stamp & vbTab & clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, KEY) & vbCrLf)
+    End Sub
+
+    Friend Shared Function SavedFields(ByVal stamp As String) As String()
+        Return File.ReadAllLines(AppPath & "Dat/" & stamp)(0).Split(vbTab)
     End Function
 
     Friend Shared Function Log() As String
