@@ -3,6 +3,7 @@
 ''' in IE_PAGES is one IE window.
 ''' </summary>
 Public Class WebTests
+    Implements IDisposable
 
     Private Const PAGE As String = "<html><head><title>Sign up</title></head><body><form name=""f1"">" &
         "<input type=""text"" name=""user"" value=""alice"" autofocus><input type=""password"" id=""pw"" value=""secret"">" &
@@ -12,11 +13,34 @@ Public Class WebTests
         "<input type=""radio"" name=""size"" value=""s""><input type=""radio"" name=""size"" value=""l"" checked>" &
         "<input type=""hidden"" name=""h"" value=""x""><input type=""submit"" value=""Go""></form></body></html>"
 
-    Private ReadOnly pagePath As String = Path.Combine(Ui.AppPath, "page.html")
+    ''' <summary>A page of its own for each test: IE keeps a window's title while it shows the page.</summary>
+    Private ReadOnly pagePath As String = Path.Combine(Ui.AppPath, Guid.NewGuid().ToString("N") & ".html")
+
+    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Byte()) As Integer
+
+    ''' <summary>The title of the first IE window (WM_GETTEXT).</summary>
+    Private Shared Function IeTitle() As String
+        Dim byt(1023) As Byte
+        Dim n As Integer = SendMessage(&H1000, &HD, byt.Length, byt)
+        Return Text.Encoding.GetEncoding("SHIFT-JIS").GetString(byt, 0, n)
+    End Function
+
+    Private Function PageValue() As String
+        Return Text.RegularExpressions.Regex.Match(File.ReadAllText(pagePath), "name=""user"" value=""([^""]*)""").Groups(1).Value
+    End Function
+
+    ''' <summary>The page with another user name, as if the user had typed it.</summary>
+    Private Sub ChangePage(ByVal user As String)
+        File.WriteAllText(pagePath, PAGE.Replace("alice", user))
+    End Sub
 
     Public Sub New()
         Ui.Reset()
         File.WriteAllText(pagePath, PAGE)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        File.Delete(pagePath)
     End Sub
 
     ''' <summary>Shows the page in IE, saves its form and waits for the menus to list it.</summary>
@@ -55,6 +79,96 @@ Public Class WebTests
         Assert.Contains("value=""y"" checked", html)
         Assert.Contains("value=""l"" checked", html)
         Assert.DoesNotContain("value=""s"" checked", html)
+    End Sub
+
+    <Fact>
+    Public Sub SaveWebFormWithoutPageWarns()
+        Ui.Run(Sub(u)
+                   Dim m As frmMain = u.Main()
+                   u.Post(Sub() m.mnuWebFormSave.PerformClick())
+                   u.Answer("There are not form data", "OK")
+               End Sub)
+        Assert.False(File.Exists(Ui.AppPath & "Dat/Site.lst"))
+    End Sub
+
+    <Fact>
+    Public Sub InputWebAutoFillsCheckedFormOnceAndMarksTitle()
+        Ui.WriteSavedForm("20260101000001", "A", New Uri(pagePath).AbsoluteUri, "carol")
+        clsEnv.Fields.MainLoopTimer = 200
+        Ui.Run(Sub(u)
+                   Dim m As frmMain = u.Main()
+                   Environment.SetEnvironmentVariable("IE_PAGES", pagePath)
+                   Threading.Thread.Sleep(600)
+                   Assert.Equal("alice", PageValue())
+                   u.ClickItem(m.mnuAuto, 0)
+                   u.WaitFor("the check", Function() CType(m.mnuAuto.Items(0), ToolStripMenuItem).Checked)
+                   Assert.Equal("1", Ui.SavedFields("20260101000001")(18))
+                   u.WaitFor("the filled page", Function() PageValue() = "carol")
+                   u.WaitFor("the title mark", Function() IeTitle().EndsWith(clsMain.IeAddTitle))
+                   ChangePage("dave")
+                   Threading.Thread.Sleep(1000)
+                   Assert.Equal("dave", PageValue())
+                   u.ClickItem(m.mnuAuto, 0)
+                   u.WaitFor("no check", Function() Not CType(m.mnuAuto.Items(0), ToolStripMenuItem).Checked)
+               End Sub)
+        Assert.Equal("", Ui.SavedFields("20260101000001")(18))
+    End Sub
+
+    <Fact>
+    Public Sub InputFocusTextAsksOneTimePasswordOnce()
+        Ui.WriteSavedForm("20260101000001", "A", "file:///elsewhere/x.html", "carol")
+        File.WriteAllText(Ui.AppPath & "Dat/Fcus.lst", "hi" & vbTab & clsCriptDes3.CryptDesStrs("10" & Chr(2) & Chr(3) & "Hello there", True, Ui.KEY) & vbTab &
+                          clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, Ui.KEY) & vbCrLf)
+        clsEnv.Fields.Password = clsCriptDes3.CryptDesStrs("**********pw", True, "20050530")
+        clsEnv.Fields.PasswdOne = True
+        Ui.Run(Sub(u)
+                   Dim m As frmMain = u.Main()
+                   Environment.SetEnvironmentVariable("IE_PAGES", pagePath)
+                   u.WaitFor("the focus texts", Function() m.mnuFocused.Items(0).Text = "1:hi")
+                   u.ClickItem(m.mnuFocused, 0)
+                   u.Password("pw")
+                   u.WaitFor("the focus text", Function() PageValue() = "Hello there")
+                   ChangePage("bob")
+                   u.ClickItem(m.mnuFocused, 0)
+                   u.WaitFor("the focus text again", Function() PageValue() = "Hello there")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TwoMatchingFormsAskWhichOneToFill()
+        Dim url As String = New Uri(pagePath).AbsoluteUri
+        Ui.WriteSavedForm("20260101000001", "First", url, "carol")
+        Ui.WriteSavedForm("20260102030405", "Second", url, "dave")
+        Ui.Run(Sub(u)
+                   Dim m As frmMain = u.Main()
+                   Environment.SetEnvironmentVariable("IE_PAGES", pagePath)
+                   u.Post(Sub() m.mnuWebFormInput.PerformClick())
+                   Dim f As frmSelect = u.Dialog(Of frmSelect)()
+                   Assert.Equal("2026/01/02 03:04:05", f.dgvList.Rows(1).Cells(1).Value)
+                   u.Post(Sub()
+                              f.dgvList.CurrentCell = f.dgvList.Rows(1).Cells(0)
+                              f.btnSelect.PerformClick()
+                          End Sub)
+                   u.WaitFor("the filled page", Function() PageValue() = "dave")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RefusedPasswordWritesNothing()
+        Ui.WriteSavedForm("20260101000001", "A", New Uri(pagePath).AbsoluteUri, "carol")
+        clsEnv.Fields.Password = clsCriptDes3.CryptDesStrs("**********pw", True, "20050530")
+        Ui.Run(Sub(u)
+                   Dim m As frmMain = u.Main()
+                   Environment.SetEnvironmentVariable("IE_PAGES", pagePath)
+                   u.Post(Sub() m.mnuWebFormInput.PerformClick())
+                   u.Password("wrong")
+                   u.Answer("Password error", "OK")
+                   Dim p As frmPasswd = u.Dialog(Of frmPasswd)()
+                   u.Post(Sub() p.Close())
+                   u.Closed(p)
+                   u.WaitFor("the end of the round", Function() IeTitle().EndsWith(clsMain.IeAddTitle))
+               End Sub)
+        Assert.Equal("alice", PageValue())
     End Sub
 
 End Class
