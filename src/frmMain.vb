@@ -266,6 +266,7 @@ Public Class frmMain
             SyncLock LockObj
 
                 tmrMain.Enabled = False
+                nicMain.Visible = False
                 nicMain.Icon = Nothing
 
                 WriteTraceLog(strApp & "-----E N D-----", Nothing)
