@@ -91,7 +91,7 @@ Public Class MenuTests
                    Dim m As frmMain = u.Main()
                    u.ClickItem(m.mnuRename, 0)
                    Dim f As frmRename = u.Dialog(Of frmRename)()
-                   Assert.Equal("A", f.txtTitle.Text)
+                   u.WaitFor("the name", Function() f.txtTitle.Text = "A")
                    u.Post(Sub()
                               f.txtTitle.Text = "My form"
                               f.btnOK.PerformClick()
@@ -108,7 +108,7 @@ Public Class MenuTests
                    Dim m As frmMain = u.Main()
                    u.ClickItem(m.mnuEdit, 0)
                    Dim f As frmEditData = u.Dialog(Of frmEditData)()
-                   Assert.Equal("a", f.dgvList.Rows(0).Cells(6).Value)
+                   u.WaitFor("the grid", Function() CStr(f.dgvList.Rows(0).Cells(6).Value) = "a")
                    u.Post(Sub()
                               f.dgvList.Rows(0).Cells(6).Value = "carol"
                               f.btnSave.PerformClick()

@@ -144,7 +144,7 @@ Public Class WebTests
                    Environment.SetEnvironmentVariable("IE_PAGES", pagePath)
                    u.Post(Sub() m.mnuWebFormInput.PerformClick())
                    Dim f As frmSelect = u.Dialog(Of frmSelect)()
-                   Assert.Equal("2026/01/02 03:04:05", f.dgvList.Rows(1).Cells(1).Value)
+                   u.WaitFor("the list", Function() CStr(f.dgvList.Rows(1).Cells(1).Value) = "2026/01/02 03:04:05")
                    u.Post(Sub()
                               f.dgvList.CurrentCell = f.dgvList.Rows(1).Cells(0)
                               f.btnSelect.PerformClick()
