@@ -9,7 +9,7 @@ Public Interface IHTMLDocument2
     ReadOnly Property title As String
     ReadOnly Property activeElement As IHTMLElement
     ReadOnly Property all As HTMLElementCollection
-    ReadOnly Property frames As FramesCollection
+    ReadOnly Property frames As HTMLElementCollection
     Sub close()
 End Interface
 
@@ -100,10 +100,10 @@ Public Class HTMLDocumentClass
         End Get
     End Property
 
-    Public ReadOnly Property frames As FramesCollection Implements IHTMLDocument2.frames
+    Public ReadOnly Property frames As HTMLElementCollection Implements IHTMLDocument2.frames
         Get
             Dim dir As String = System.IO.Path.GetDirectoryName(path)
-            Return New FramesCollection(doc.DocumentNode.Descendants().Where(Function(n) (n.Name = "iframe" Or n.Name = "frame") AndAlso n.GetAttributeValue("src", "") <> "").Select(Function(n) New HTMLWindow2(New HTMLDocumentClass(System.IO.Path.Combine(dir, HtmlEntity.DeEntitize(n.GetAttributeValue("src", "")))))).ToList())
+            Return New HTMLElementCollection(doc.DocumentNode.Descendants().Where(Function(n) (n.Name = "iframe" Or n.Name = "frame") AndAlso n.GetAttributeValue("src", "") <> "").Select(Function(n) New HTMLWindow2(New HTMLDocumentClass(System.IO.Path.Combine(dir, HtmlEntity.DeEntitize(n.GetAttributeValue("src", "")))))).ToList())
         End Get
     End Property
 
@@ -112,28 +112,13 @@ Public Class HTMLDocumentClass
 
 End Class
 
+''' <summary>
+''' The elements of a document, or its frames (HTMLWindow2).
+''' </summary>
 Public Class HTMLElementCollection
-    Private ReadOnly items As List(Of HTMLElementClass)
+    Private ReadOnly items As IList
 
-    Friend Sub New(ByVal items As List(Of HTMLElementClass))
-        Me.items = items
-    End Sub
-
-    Public ReadOnly Property length As Integer
-        Get
-            Return items.Count
-        End Get
-    End Property
-
-    Public Function item(ByVal index As Object) As Object
-        Return items(CInt(index))
-    End Function
-End Class
-
-Public Class FramesCollection
-    Private ReadOnly items As List(Of HTMLWindow2)
-
-    Friend Sub New(ByVal items As List(Of HTMLWindow2))
+    Friend Sub New(ByVal items As IList)
         Me.items = items
     End Sub
 

@@ -11,7 +11,10 @@ Public Class WebTests
         "<select name=""color""><option value=""r"">Red</option><option value=""g"" selected>Green</option></select>" &
         "<input type=""checkbox"" name=""agree"" value=""y"" checked>" &
         "<input type=""radio"" name=""size"" value=""s""><input type=""radio"" name=""size"" value=""l"" checked>" &
-        "<input type=""hidden"" name=""h"" value=""x""><input type=""submit"" value=""Go""></form></body></html>"
+        "<input type=""hidden"" name=""h"" value=""x""><input type=""submit"" value=""Go""></form>" &
+        "<iframe src=""frame.html""></iframe></body></html>"
+
+    Private ReadOnly framePath As String = Path.Combine(Ui.AppPath, "frame.html")
 
     ''' <summary>A page of its own for each test: IE keeps a window's title while it shows the page.</summary>
     Private ReadOnly pagePath As String = Path.Combine(Ui.AppPath, Guid.NewGuid().ToString("N") & ".html")
@@ -37,6 +40,7 @@ Public Class WebTests
     Public Sub New()
         Ui.Reset()
         File.WriteAllText(pagePath, PAGE)
+        File.WriteAllText(framePath, "<html><body><form id=""f2""><input name=""city"" value=""Paris""></form></body></html>")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -57,7 +61,8 @@ Public Class WebTests
         Ui.Run(Sub(u) SaveForm(u))
         Dim dat As String = File.ReadAllLines(Ui.AppPath & "Dat/Site.lst").Single().Split(vbTab)(0)
         Dim lines() As String = File.ReadAllLines(Ui.AppPath & "Dat/" & dat)
-        Assert.Equal(7, lines.Length)
+        Assert.Equal(8, lines.Length)
+        Assert.Equal({"Sign up", "f2", "input", "text", "city"}, lines(7).Split(vbTab).Where(Function(x, i) i = 0 Or (i >= 2 And i <= 5)))
         Assert.DoesNotContain("secret", String.Concat(lines))
         Assert.StartsWith("Sign up" & vbTab & New Uri(pagePath).AbsoluteUri & vbTab & "f1" & vbTab & "input" & vbTab & "password" & vbTab & "pw" & vbTab, lines(1))
     End Sub
@@ -68,8 +73,9 @@ Public Class WebTests
                    Dim m As frmMain = SaveForm(u)
                    File.WriteAllText(pagePath, PAGE.Replace("alice", "bob").Replace("secret", "x").Replace("hello", "bye") _
                        .Replace("<option value=""g"" selected>", "<option value=""g"">").Replace(" checked>", ">"))
+                   File.WriteAllText(framePath, File.ReadAllText(framePath).Replace("Paris", "Rome"))
                    u.Post(Sub() m.mnuWebFormInput.PerformClick())
-                   u.WaitFor("the filled page", Function() File.ReadAllText(pagePath).Contains("value=""l"" checked"))
+                   u.WaitFor("the filled frame", Function() File.ReadAllText(framePath).Contains("Paris"))
                End Sub)
         Dim html As String = File.ReadAllText(pagePath)
         Assert.Contains("value=""alice""", html)
@@ -119,10 +125,11 @@ Public Class WebTests
         Ui.WriteSavedForm("20260101000001", "A", "file:///elsewhere/x.html", "carol")
         File.WriteAllText(Ui.AppPath & "Dat/Fcus.lst", "hi" & vbTab & clsCriptDes3.CryptDesStrs("10" & Chr(2) & Chr(3) & "Hello there", True, Ui.KEY) & vbTab &
                           clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, Ui.KEY) & vbCrLf)
-        clsEnv.Fields.Password = clsCriptDes3.CryptDesStrs("**********pw", True, "20050530")
-        clsEnv.Fields.PasswdOne = True
         Ui.Run(Sub(u)
                    Dim m As frmMain = u.Main()
+                   u.Post(Sub() m.mnuPswLockOne.PerformClick())
+                   u.Password("pw", "pw")
+                   u.WaitFor("the lock", Function() m.mnuPswLockOne.Checked)
                    Environment.SetEnvironmentVariable("IE_PAGES", pagePath)
                    u.WaitFor("the focus texts", Function() m.mnuFocused.Items(0).Text = "1:hi")
                    u.ClickItem(m.mnuFocused, 0)
