@@ -4,17 +4,13 @@
 ''' </summary>
 Module modLog
 
-    Private ReadOnly LockLog As New Object
-
     Public Sub WriteTraceLog(ByVal message As String, ByVal ex As Exception)
         Try
             Dim strLine As String = Now.ToString("yyyy/MM/dd HH:mm:ss.fff") & vbTab & message
             If ex IsNot Nothing Then
                 strLine = strLine & vbTab & ex.Message & vbCrLf & ex.StackTrace
             End If
-            SyncLock LockLog
-                System.IO.File.AppendAllText(clsMain.AppPath & clsMain.ProgTitle & ".log", strLine & vbCrLf)
-            End SyncLock
+            System.IO.File.AppendAllText(clsMain.AppPath & clsMain.ProgTitle & ".log", strLine & vbCrLf)
         Catch ex2 As Exception
         End Try
     End Sub
