@@ -1264,7 +1264,7 @@ Public Class frmMain
     ''' <summary>
     ''' nicMain_Click、MenuInputWebForm_Click
     ''' </summary>
-    Private Sub nicMain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles nicMain.Click
+    Private Sub nicMain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles nicMain.MouseClick
 
         Try
 
