@@ -47,16 +47,18 @@ Friend Class Ui
         Dim t As New Thread(Sub()
                                 u.ctl = New Control
                                 Dim h As IntPtr = u.ctl.Handle
+                                ' The main form that clsMain.Main runs.
+                                Dim main As frmMain = Global.WebFormInput.My.MyProject.Forms.frmMain
                                 Dim drv As New Thread(Sub()
                                                           Try
                                                               script(u)
                                                           Catch ex As Exception
                                                               err = ex
                                                           End Try
-                                                          ' Ends the program: its open dialogs first.
+                                                          ' Ends the program: its open dialogs first, then End.
                                                           Dim limit As Date = Now.AddSeconds(20)
                                                           Do Until mainDone Or Now > limit
-                                                              u.Post(AddressOf CloseTop)
+                                                              u.Post(Sub() CloseTop(main))
                                                               Thread.Sleep(300)
                                                           Loop
                                                       End Sub)
@@ -75,12 +77,17 @@ Friend Class Ui
         Assert.True(ended, "the program did not end")
     End Sub
 
-    Private Shared Sub CloseTop()
+    ''' <summary>
+    ''' Ends the program as its user does: closes the open dialog, else clicks End in the tray menu,
+    ''' between rounds. Inside the program's Application.DoEvents a round or a menu's work is still
+    ''' running (the tray menu is hidden while a fill runs), so End waits for the next try.
+    ''' </summary>
+    Private Shared Sub CloseTop(ByVal main As frmMain)
         Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
         If f IsNot Nothing Then
             f.DialogResult = DialogResult.Cancel
-        Else
-            Global.WebFormInput.My.MyProject.Forms.frmMain.Close()
+        ElseIf Not main.IsDisposed AndAlso Not New StackTrace().GetFrames().Any(Function(x) x.GetMethod().Name = "DoEvents") Then
+            main.mnuEnd.PerformClick()
         End If
     End Sub
 
