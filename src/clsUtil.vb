@@ -115,7 +115,7 @@ Public Class clsUtil
                         paraAdd += """"
                     End If
                     paraAdd += str
-                    If (i + 1 < paraonly.Length - 1 AndAlso
+                    If (i + 1 <= paraonly.Length - 1 AndAlso
                         (paraonly.Substring(i + 1, 1) = " " Or
                          paraonly.Substring(i + 1, 1) = """")) _
                       Or i = paraonly.Length - 1 Then
@@ -137,6 +137,7 @@ Public Class clsUtil
             newProcess.WaitForExit()
         End If
 
+        If Not newProcess Is Nothing Then newProcess.Dispose()
         newProcess = Nothing
         psInfo = Nothing
 

@@ -114,9 +114,10 @@ Public Class frmFocused
                 sw.Close()
                 ' Cleared so Finally does not close it again.
                 sw = Nothing
-                ' An exception while writing skips this message and is not passed to SystemError.
+                ' An exception while writing skips this message and goes on to SystemError.
                 MessageBox.Show("保存しました。　　　　　　" & vbCrLf & "(It was completed)", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch ex As Exception
+                Throw
             Finally
                 If sw Is Nothing = False Then
                     sw.Close()

@@ -333,6 +333,7 @@ Public Class frmMain
                         Next
 
                     Catch ex As System.Exception
+                        Throw
                     Finally
                         If Not stOut1 Is Nothing Then stOut1.Close()
 
@@ -350,6 +351,7 @@ Public Class frmMain
                         Next
 
                     Catch ex As System.Exception
+                        Throw
                     Finally
                         If Not stOut Is Nothing Then stOut.Close()
 
@@ -460,6 +462,7 @@ Public Class frmMain
                                             strTogl & vbTab & colSiteList(lngSelect)(intInpt)(19))
                     Next
                 Catch ex As System.Exception
+                    Throw
                 Finally
                     If Not stOut Is Nothing Then stOut.Close()
 
@@ -602,6 +605,7 @@ Public Class frmMain
                         Next
 
                     Catch ex As System.Exception
+                        Throw
                     Finally
                         If Not stOut Is Nothing Then stOut.Close()
 
@@ -680,6 +684,7 @@ Public Class frmMain
                             stOut.WriteLine("" & colSiteList(intInpt)(1)(19) & vbTab & clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, "YOUR_CRYPT_KEY"))
                         Next
                     Catch ex As System.Exception
+                        Call SystemError(strApp & "." & strFnc, ex)
                     Finally
                         If Not stOut Is Nothing Then stOut.Close()
 
@@ -766,6 +771,7 @@ Public Class frmMain
                         Next
 
                     Catch ex As System.Exception
+                        Throw
                     Finally
                         If Not stOut Is Nothing Then stOut.Close()
 

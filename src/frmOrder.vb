@@ -68,6 +68,7 @@ Public Class frmOrder
                         clsCriptDes3.CryptDesStrs(clsEnv.Fields.VersionDate2, True, "YOUR_CRYPT_KEY"))
                 Next
             Catch ex As Exception
+                Throw
             Finally
                 If stWriter IsNot Nothing Then
                     stWriter.Close()

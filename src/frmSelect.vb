@@ -54,8 +54,8 @@ Public Class frmSelect
 
         Try
             ' Every way of closing, including the title-bar close button, passes through here, so
-            ' the current row's No. always becomes the selection.
-            frmMain.intSelectDat = Int(dgvList.CurrentRow.Cells(0).Value)
+            ' the current row's No. always becomes the selection; with no row it stays 0.
+            If Not dgvList.CurrentRow Is Nothing Then frmMain.intSelectDat = Int(dgvList.CurrentRow.Cells(0).Value)
             dgvList.Focus()
 
         Catch ex As Exception

@@ -305,7 +305,7 @@ Module modSetForm
                                 'フォーカスが変更されている場合
                                 If Not strFocused = "" Then
                                     Try
-                                        Dim objComm As HTMLInputElementClass = spDoc.activeElement
+                                        Dim objComm As Object = spDoc.activeElement
                                         Dim blnEnb As Boolean = True
                                         Dim stTagName As String = objComm.tagName.ToLower
                                         If stTagName = "input" Then
@@ -514,7 +514,7 @@ Module modSetForm
                                     'ウインドウタイトルの更新（IE）
                                     If blnIeRed = False And blnWebOk Then
                                         strTtl = StripNulls(bytTtl) & clsMain.IeAddTitle
-                                        bytTtl = System.Text.Encoding.GetEncoding("SHIFT-JIS").GetBytes(strTtl)
+                                        bytTtl = System.Text.Encoding.GetEncoding("SHIFT-JIS").GetBytes(strTtl & vbNullChar)
                                         Ret = SendMessage(intWinHandle, WM_SETTEXT, Nothing, bytTtl)
                                     End If
                                 End If

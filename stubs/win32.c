@@ -87,19 +87,12 @@ int RegisterWindowMessageA(const char *name) {
     return 0xC000 + nmessages++;
 }
 
-/* WM_SETTEXT's text comes from a managed byte array that has no closing NUL: Mono passes a
-   pointer to its data, and the array's length stands in the word just before it. */
-static size_t managed_length(const char *data) {
-    size_t len = *(const uintptr_t *)(data - sizeof(uintptr_t));
-    return len < sizeof titles[0] ? len : sizeof titles[0] - 1;
-}
-
 int SendMessageA(int hwnd, int msg, int wparam, char *lparam) {
     int i = page_of(hwnd);
     if (i < 0 || hwnd != TOP(i) || !lparam) return 0;
     if (msg == WM_GETTEXT) return copy_text(titles[i], lparam, wparam);
     if (msg == WM_SETTEXT) {
-        size_t len = strnlen(lparam, managed_length(lparam));
+        size_t len = strnlen(lparam, sizeof titles[0] - 1);
         memcpy(titles[i], lparam, len);
         titles[i][len] = 0;
         return 1;

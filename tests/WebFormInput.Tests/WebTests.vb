@@ -138,6 +138,10 @@ Public Class WebTests
                    ChangePage("bob")
                    u.ClickItem(m.mnuFocused, 0)
                    u.WaitFor("the focus text again", Function() PageValue() = "Hello there")
+                   ' A textarea with the focus takes the text too.
+                   File.WriteAllText(pagePath, PAGE.Replace(" autofocus", "").Replace("<textarea name=""note"">", "<textarea name=""note"" autofocus>"))
+                   u.ClickItem(m.mnuFocused, 0)
+                   u.WaitFor("the focus text in the textarea", Function() File.ReadAllText(pagePath).Contains(">Hello there</textarea>"))
                End Sub)
     End Sub
 
