@@ -51,20 +51,20 @@ ErrorHandler:
         strDiscard = ""
         Dim chBuffer(-1) As Byte
         Dim x As Long
-        Dim Cac As Long
+        Dim accum As Long
         Dim bytDecodedData() As Byte
         ReDim bytDecodedData(-1)
         For x = 0 To Len(strData) - 1
             If (x Mod 4) = 0 Then
-                Cac = 0
+                accum = 0
                 strDiscard = ""
             End If
             ' Characters outside the table, such as "=", count as six zero bits and each one
             ' trims one byte from its group.
             If InStr(Base64Chars, Mid(strData, x + 1, 1)) > 0 Then
-                Cac = Cac * 64 + (InStr(Base64Chars, Mid(strData, x + 1, 1)) - 1)
+                accum = accum * 64 + (InStr(Base64Chars, Mid(strData, x + 1, 1)) - 1)
             Else
-                Cac = Cac * 64
+                accum = accum * 64
                 strDiscard = strDiscard & Mid(strData, x + 1, 1)
             End If
             If (x Mod 4) = 3 Or x = Len(strData) - 1 Then
@@ -75,9 +75,9 @@ ErrorHandler:
                 Else
                     ReDim Preserve bytDecodedData(UBound(bytDecodedData) + 3)
                 End If
-                bytDecodedData(UBound(bytDecodedData) - 2) = (Cac \ 65536) Mod 256
-                bytDecodedData(UBound(bytDecodedData) - 1) = (Cac \ 256) Mod 256
-                bytDecodedData(UBound(bytDecodedData) - 0) = (Cac \ 1) Mod 256
+                bytDecodedData(UBound(bytDecodedData) - 2) = (accum \ 65536) Mod 256
+                bytDecodedData(UBound(bytDecodedData) - 1) = (accum \ 256) Mod 256
+                bytDecodedData(UBound(bytDecodedData) - 0) = (accum \ 1) Mod 256
                 ' Example: "TQ==" decodes to 77, 0, 0, and its two discards leave just 77.
                 ReDim Preserve bytDecodedData(UBound(bytDecodedData) - Len(strDiscard))
             End If

@@ -70,7 +70,7 @@ Public Class clsUtil
         Dim exeonly As String = exePara
         Dim paraonly As String = ""
         Dim paraAdd As String
-        Dim j As Boolean
+        Dim quoted As Boolean
         Dim s As Boolean
         Dim i As Integer
         Dim str As String
@@ -93,7 +93,7 @@ Public Class clsUtil
 
         paraAdd = ""
         If paraonly <> "" Then
-            j = False
+            quoted = False
             s = False
             ' Rebuilds the arguments: quoted spans are copied as they are, each unquoted word is
             ' wrapped in quotes, and runs of spaces shrink to one. Example: a "b c" becomes "a" "b c".
@@ -101,8 +101,8 @@ Public Class clsUtil
                 str = paraonly.Substring(i, 1)
                 If str = """" Then '########################## 処理追加
                     paraAdd += str '########################## 処理追加
-                    j = (j = False) '########################## 処理追加
-                ElseIf j Then
+                    quoted = (quoted = False) '########################## 処理追加
+                ElseIf quoted Then
                     paraAdd += str
                     If i = paraonly.Length - 1 Then
                         ' Closes a quote left open at the end of the text.

@@ -22,7 +22,7 @@ Partial Class frmSelect
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSelect))
         Me.dgvList = New System.Windows.Forms.DataGridView
         Me.clmNo = New System.Windows.Forms.DataGridViewTextBoxColumn
-        Me.cmlSaveDate = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.clmSaveDate = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.clmSaveTitle = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.btnSelect = New System.Windows.Forms.Button
         CType(Me.dgvList, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -34,7 +34,7 @@ Partial Class frmSelect
         Me.dgvList.AllowUserToDeleteRows = False
         Me.dgvList.AllowUserToResizeRows = False
         Me.dgvList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.dgvList.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.clmNo, Me.cmlSaveDate, Me.clmSaveTitle})
+        Me.dgvList.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.clmNo, Me.clmSaveDate, Me.clmSaveTitle})
         Me.dgvList.Location = New System.Drawing.Point(8, 8)
         Me.dgvList.MultiSelect = False
         Me.dgvList.Name = "dgvList"
@@ -53,13 +53,13 @@ Partial Class frmSelect
         Me.clmNo.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         Me.clmNo.Width = 40
         '
-        'cmlSaveDate
+        'clmSaveDate
         '
-        Me.cmlSaveDate.HeaderText = "Save Date Dime"
-        Me.cmlSaveDate.Name = "cmlSaveDate"
-        Me.cmlSaveDate.ReadOnly = True
-        Me.cmlSaveDate.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
-        Me.cmlSaveDate.Width = 150
+        Me.clmSaveDate.HeaderText = "Save Date Dime"
+        Me.clmSaveDate.Name = "clmSaveDate"
+        Me.clmSaveDate.ReadOnly = True
+        Me.clmSaveDate.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.clmSaveDate.Width = 150
         '
         'clmSaveTitle
         '
@@ -101,6 +101,6 @@ Partial Class frmSelect
     Friend WithEvents dgvList As System.Windows.Forms.DataGridView
     Friend WithEvents btnSelect As System.Windows.Forms.Button
     Friend WithEvents clmNo As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents cmlSaveDate As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmSaveDate As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents clmSaveTitle As System.Windows.Forms.DataGridViewTextBoxColumn
 End Class

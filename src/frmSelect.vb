@@ -1,9 +1,9 @@
 Public Class frmSelect
 
     Private Sub frmSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim abc As New System.Diagnostics.StackTrace(False)
-        Dim funcnm As String = abc.GetFrame(0).GetMethod.ReflectedType.FullName
-        Dim stackFrameName As String = abc.GetFrame(0).GetMethod.Name
+        Dim st As New System.Diagnostics.StackTrace(False)
+        Dim clsname As String = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        Dim funcnm As String = st.GetFrame(0).GetMethod.Name
 
         Try
             Text = "Please select data for " & clsMain.ProgTitle
@@ -16,18 +16,18 @@ Public Class frmSelect
             ' The loop counts from 1 while grid rows count from 0. Row i - 1 is the row just added
             ' only because the grid was cleared first.
             For i As Integer = 1 To frmMain.colSelectDat.Count
-                Dim m_idx As Integer = Int(frmMain.colSelectDat(i))
-                Dim sDtime As String = frmMain.colSiteList(m_idx)(1)(19)
+                Dim intIdx As Integer = Int(frmMain.colSelectDat(i))
+                Dim sDtime As String = frmMain.colSiteList(intIdx)(1)(19)
                 ' The stamp must be at least 14 characters in the form YYYYMMDDhhmmss; it becomes
                 ' YYYY/MM/DD hh:mm:ss. A shorter value throws, which ends the loop and shows the
                 ' error.
                 sDtime = sDtime.Substring(0, 4) & "/" & sDtime.Substring(4, 2) & "/" & sDtime.Substring(6, 2) & " " & sDtime.Substring(8, 2) & ":" & sDtime.Substring(10, 2) & ":" & sDtime.Substring(12, 2)
-                Dim sName As String = frmMain.colSiteList(m_idx)(1)(10)
+                Dim sName As String = frmMain.colSiteList(intIdx)(1)(10)
 
                 dgvList.Rows.Add()
                 ' Cell 0 holds the index into colSiteList, not the list position; FormClosed reads
                 ' it back.
-                dgvList.Rows(i - 1).Cells(0).Value = m_idx
+                dgvList.Rows(i - 1).Cells(0).Value = intIdx
                 dgvList.Rows(i - 1).Cells(1).Value = sDtime
                 dgvList.Rows(i - 1).Cells(2).Value = sName
             Next
@@ -43,14 +43,14 @@ Public Class frmSelect
             End If
 
         Catch ex As Exception
-            SystemError(funcnm & "." & stackFrameName, ex)
+            SystemError(clsname & "." & funcnm, ex)
         End Try
     End Sub
 
     Private Sub frmSelect_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim abc As New System.Diagnostics.StackTrace(False)
-        Dim funcnm As String = abc.GetFrame(0).GetMethod.ReflectedType.FullName
-        Dim stackFrameName As String = abc.GetFrame(0).GetMethod.Name
+        Dim st As New System.Diagnostics.StackTrace(False)
+        Dim clsname As String = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        Dim funcnm As String = st.GetFrame(0).GetMethod.Name
 
         Try
             ' Every way of closing, including the title-bar close button, passes through here, so
@@ -59,40 +59,40 @@ Public Class frmSelect
             dgvList.Focus()
 
         Catch ex As Exception
-            SystemError(funcnm & "." & stackFrameName, ex)
+            SystemError(clsname & "." & funcnm, ex)
         End Try
     End Sub
 
     Private Sub btnSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelect.Click
-        Dim abc As New System.Diagnostics.StackTrace(False)
-        Dim funcnm As String = abc.GetFrame(0).GetMethod.ReflectedType.FullName
-        Dim stackFrameName As String = abc.GetFrame(0).GetMethod.Name
+        Dim st As New System.Diagnostics.StackTrace(False)
+        Dim clsname As String = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        Dim funcnm As String = st.GetFrame(0).GetMethod.Name
 
         Try
             Me.Close()
 
         Catch ex As Exception
-            SystemError(funcnm & "." & stackFrameName, ex)
+            SystemError(clsname & "." & funcnm, ex)
         End Try
     End Sub
 
     Private Sub dgvList_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvList.CellDoubleClick
-        Dim abc As New System.Diagnostics.StackTrace(False)
-        Dim funcnm As String = abc.GetFrame(0).GetMethod.ReflectedType.FullName
-        Dim stackFrameName As String = abc.GetFrame(0).GetMethod.Name
+        Dim st As New System.Diagnostics.StackTrace(False)
+        Dim clsname As String = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        Dim funcnm As String = st.GetFrame(0).GetMethod.Name
 
         Try
             Me.Close()
 
         Catch ex As Exception
-            SystemError(funcnm & "." & stackFrameName, ex)
+            SystemError(clsname & "." & funcnm, ex)
         End Try
     End Sub
 
     Private Sub dgvList_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgvList.KeyDown
-        Dim abc As New System.Diagnostics.StackTrace(False)
-        Dim funcnm As String = abc.GetFrame(0).GetMethod.ReflectedType.FullName
-        Dim stackFrameName As String = abc.GetFrame(0).GetMethod.Name
+        Dim st As New System.Diagnostics.StackTrace(False)
+        Dim clsname As String = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        Dim funcnm As String = st.GetFrame(0).GetMethod.Name
 
         Try
             If e.KeyCode = Keys.Enter Then
@@ -103,7 +103,7 @@ Public Class frmSelect
             End If
 
         Catch ex As Exception
-            SystemError(funcnm & "." & stackFrameName, ex)
+            SystemError(clsname & "." & funcnm, ex)
         End Try
     End Sub
 

@@ -47,7 +47,7 @@ Module modSetForm
     ''' Window handle and site number last picked in frmSelect, so the menu is not shown again on
     ''' every pass over the same window.
     ''' </summary>
-    Private strSelHwnBak As Integer = 0
+    Private intSelHwnBak As Integer = 0
     Private intSelNoBak As Integer = 0
     ''' <summary>
     ''' Site and window of the current fill round. A change in either restarts the round by zeroing
@@ -259,23 +259,23 @@ Module modSetForm
                             ObjectFromLresult(lngResult, New System.Guid("626FC520-A41E-11CF-A731-00A0C9082637"), 0, spDoc)
 
                             'フレームのHTMLオブジェクト取得
-                            Dim strFrmUrlDmy As String = ""
                             Dim strFrmUrl As String = ""
+                            Dim strFrmTtl As String = ""
                             Dim strFrmUrlDir As String = ""
                             ' Up to 10 reads with 100 ms between failures, because url or title
                             ' can throw while the document is busy.
                             For j As Integer = 1 To 10
                                 Try
                                     If Not spDoc Is Nothing Then
-                                        strFrmUrlDmy = spDoc.url.ToString
-                                        Dim strFrmUrlLowD As String = strFrmUrlDmy.ToLower
+                                        strFrmUrl = spDoc.url.ToString
+                                        Dim strFrmUrlLow As String = strFrmUrl.ToLower
                                         ' Only these schemes are handled. Any other page returns 1
                                         ' and enumeration goes on with the next child.
-                                        If Not strFrmUrlLowD.IndexOf("ftp:") = 0 And Not strFrmUrlLowD.IndexOf("http:") = 0 And Not strFrmUrlLowD.IndexOf("https:") = 0 And Not strFrmUrlLowD.IndexOf("about:") = 0 And Not strFrmUrlLowD.IndexOf("file:") = 0 And Not strFrmUrlLowD.IndexOf("gopher:") = 0 And Not strFrmUrlLowD.IndexOf("news:") = 0 Then
+                                        If Not strFrmUrlLow.IndexOf("ftp:") = 0 And Not strFrmUrlLow.IndexOf("http:") = 0 And Not strFrmUrlLow.IndexOf("https:") = 0 And Not strFrmUrlLow.IndexOf("about:") = 0 And Not strFrmUrlLow.IndexOf("file:") = 0 And Not strFrmUrlLow.IndexOf("gopher:") = 0 And Not strFrmUrlLow.IndexOf("news:") = 0 Then
                                             Return 1
                                         End If
-                                        strFrmUrlDmy = strFrmUrlDmy.Replace("\", "/")
-                                        strFrmUrlDir = strFrmUrlDmy
+                                        strFrmUrl = strFrmUrl.Replace("\", "/")
+                                        strFrmUrlDir = strFrmUrl
                                         Dim intFrmUrlDir As Integer = strFrmUrlDir.IndexOf("?")
                                         If intFrmUrlDir > 0 Then
                                             strFrmUrlDir = strFrmUrlDir.Substring(0, intFrmUrlDir)
@@ -285,10 +285,10 @@ Module modSetForm
                                             strFrmUrlDir = strFrmUrlDir.Substring(0, intFrmUrlDir + 1)
                                         End If
                                         If strPswUrlBak2 <> strFrmUrlDir Then strPswUrlBak2 = ""
-                                        strFrmUrl = spDoc.title.ToString
+                                        strFrmTtl = spDoc.title.ToString
                                         ' An untitled page is matched by its directory URL, so
                                         ' header (0) must hold that directory.
-                                        If strFrmUrl = "" Then strFrmUrl = strFrmUrlDir
+                                        If strFrmTtl = "" Then strFrmTtl = strFrmUrlDir
 
                                         Exit For
                                     End If
@@ -375,7 +375,7 @@ Module modSetForm
                                 Dim intSystm As Integer = 0
                                 Dim colSysDat As New Collection
                                 For i As Integer = 1 To colSiteList.Count
-                                    If strFrmUrl = colSiteList(i)(1)(0) Then
+                                    If strFrmTtl = colSiteList(i)(1)(0) Then
                                         Dim strMtcUrl As String = colSiteList(i)(1)(1)
 
                                         Dim intFrmUrlDir As Integer = strMtcUrl.IndexOf("?")
@@ -387,7 +387,7 @@ Module modSetForm
                                             strMtcUrl = strMtcUrl.Substring(0, intFrmUrlDir + 1)
                                         End If
 
-                                        If ((strFrmUrlDmy.IndexOf(strMtcUrl) = 0) Or (strMtcUrl.IndexOf(strFrmUrlDmy) = 0)) AndAlso IsSameAuthority(strFrmUrlDmy, CStr(colSiteList(i)(1)(1))) Then
+                                        If ((strFrmUrl.IndexOf(strMtcUrl) = 0) Or (strMtcUrl.IndexOf(strFrmUrl) = 0)) AndAlso IsSameAuthority(strFrmUrl, CStr(colSiteList(i)(1)(1))) Then
                                             If blnManu Then
                                                 colSysDat.Add("" & i)
                                             Else
@@ -411,11 +411,11 @@ Module modSetForm
 
                                         ' Manual mode always shows the selection menu again.
                                         If blnManu Then
-                                            strSelHwnBak = 0
+                                            intSelHwnBak = 0
                                         End If
 
                                         Dim blnNewHndl As Boolean = False
-                                        If Not strSelHwnBak = hWnd Then
+                                        If Not intSelHwnBak = hWnd Then
                                             'ウインドウハンドルが前回と異なる=>メニュー表示
                                             blnNewHndl = True
                                         Else
@@ -444,7 +444,7 @@ Module modSetForm
                                             ' filling.
                                             intSystm = frmMain.intSelectDat
                                             intSelNoBak = intSystm
-                                            strSelHwnBak = hWnd
+                                            intSelHwnBak = hWnd
                                         End If
                                     Else    '該当するシステムが1つの場合
                                         intSystm = CInt((Int(colSysDat(1))))
@@ -473,7 +473,7 @@ Module modSetForm
                                         blnPswOkFlg = True
                                         ' Clearing the flag first means one refused prompt blocks
                                         ' writes for the rest of this pass only.
-                                        Call SetWebFormAll(strFrmUrlDmy, strFrmUrlDir, strFrmUrl, spDoc)
+                                        Call SetWebFormAll(strFrmUrl, strFrmUrlDir, strFrmTtl, spDoc)
 
                                         'フォーム入力回数をカウントする
                                         If intSetNum < colFormVal.Count Then
@@ -493,7 +493,7 @@ Module modSetForm
                                                 strBaloon = "(A web page may be changed...)"
                                                 frmMain.nicMain.Text = clsMain.ProgTitle & strBaloon
                                                 blnBalloon = True
-                                                WriteTraceLog(strModule & "-----A web page may be changed:" & strFrmUrlDmy, Nothing)
+                                                WriteTraceLog(strModule & "-----A web page may be changed:" & strFrmUrl, Nothing)
                                             End If
                                         Else
                                             blnWebOk = True
