@@ -62,7 +62,7 @@ Public Class frmMain
             '共通設定読込
             Call clsEnv.initialize()
 
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
 
                 If clsEnv.Fields.PasswdOne = True Then
                     mnuPswLockEna.Checked = False
@@ -500,7 +500,7 @@ Public Class frmMain
 
             'パスワードロック変更 2010/04/03
             blnPasswdOK = True
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
@@ -555,7 +555,7 @@ Public Class frmMain
             If colSiteList.Count <= 0 Then Exit Sub
             'パスワードロック変更 2010/04/03
             blnPasswdOK = True
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
@@ -643,7 +643,7 @@ Public Class frmMain
 
             'パスワードロック変更 2010/04/03
             blnPasswdOK = True
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
@@ -724,7 +724,7 @@ Public Class frmMain
 
             'パスワードロック変更 2010/04/03
             blnPasswdOK = True
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
@@ -851,7 +851,7 @@ Public Class frmMain
         Try
 
             blnPasswdOK = True
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
@@ -958,7 +958,7 @@ Public Class frmMain
 
         Try
             'パスワードロック変更 2010/04/03
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
@@ -974,7 +974,7 @@ Public Class frmMain
 
                 clsEnv.Fields.PasswdOne = False
 
-                If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+                If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                     mnuPswLockEna.Checked = True
                     mnuPswLockOne.Checked = False
                     mnuPswLockDis.Checked = False
@@ -1008,7 +1008,7 @@ Public Class frmMain
 
         Try
             'パスワードロック変更 2010/04/03
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
@@ -1022,7 +1022,7 @@ Public Class frmMain
 
             If blnPasswdOK Then
 
-                If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+                If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                     mnuPswLockEna.Checked = False
                     mnuPswLockOne.Checked = True
                     mnuPswLockDis.Checked = False
@@ -1057,16 +1057,16 @@ Public Class frmMain
         Try
 
             'パスワードロックのチェック
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 blnPasswdSet = False
                 frmPasswd.ShowDialog()
                 If blnPasswdOK Then
-                    clsEnv.Fields.Password = "***KYDAJoaJDKHGeX***"
+                    clsEnv.Fields.Password = clsEnv.NONPASS
                     Call clsEnv.serialize()
                 End If
             End If
 
-            If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+            If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                 mnuPswLockEna.Checked = True
                 mnuPswLockOne.Checked = False
                 mnuPswLockDis.Checked = False
@@ -1153,7 +1153,7 @@ Public Class frmMain
             Call ReadFcusData()
             dtDataEd = Now.Ticks
 
-            dtDataDf = CLng(2000 - ((dtDataEd - dtDataSt) / 10000))
+            dtDataDf = CLng(2000 - ((dtDataEd - dtDataSt) / TimeSpan.TicksPerMillisecond))
 
             If dtDataDf <= 0 Then dtDataDf = 1
             tmrStart.Interval = CInt(dtDataDf)

@@ -27,7 +27,7 @@ Public Class frmPasswd
                 txtPasswd2.Enabled = False
                 lblPasswd2.Enabled = False
             Else
-                If clsEnv.Fields.Password = "***KYDAJoaJDKHGeX***" Then
+                If clsEnv.Fields.Password = clsEnv.NONPASS Then
                     Me.Text = "Please input a password for " & clsMain.ProgTitle
                 Else
                     Me.Text = "Please input a New password for " & clsMain.ProgTitle
@@ -86,7 +86,7 @@ Public Class frmPasswd
 
             Else
                 '
-                If clsEnv.Fields.Password <> "***KYDAJoaJDKHGeX***" Then
+                If clsEnv.Fields.Password <> clsEnv.NONPASS Then
                     If clsCriptDes3.CryptDesStrs(clsEnv.Fields.Password, False, "20050530") <> "**********" & txtPasswd1.Text Then
                         MessageBox.Show("Password error...          ", clsMain.ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         txtPasswd1.SelectAll()

@@ -330,7 +330,7 @@ Module modSetForm
                                             Dim blnPswOk As Boolean = True
                                             ' A stored password equal to this fixed marker means
                                             ' no prompt is shown.
-                                            If Not clsEnv.Fields.Password = "***KYDAJoaJDKHGeX***" Then
+                                            If Not clsEnv.Fields.Password = clsEnv.NONPASS Then
                                                 If clsEnv.PassCheckOk = False Then
                                                     ' The prompt is shown once per directory. With
                                                     ' PasswdOne, one acceptance sets PassCheckOk and
@@ -816,7 +816,7 @@ Module modSetForm
                                     ' the last accepted one.
                                     If intSetNum = 0 Then
                                         If Not strBak = strPswUrlBak Then
-                                            If Not clsEnv.Fields.Password = "***KYDAJoaJDKHGeX***" Then
+                                            If Not clsEnv.Fields.Password = clsEnv.NONPASS Then
                                                 If clsEnv.PassCheckOk = False Then
                                                     frmMain.blnPasswdOK = False
                                                     frmMain.blnPasswdSet = False
@@ -913,7 +913,7 @@ Module modSetForm
 
             strWork = System.Text.Encoding.GetEncoding("SHIFT-JIS").GetString(bytOrg)
             Dim pos As Integer
-            pos = strWork.IndexOf(Char.MinValue) ' vbNullChar
+            pos = strWork.IndexOf(vbNullChar)
             If pos >= 0 Then
                 strWork = strWork.Substring(0, pos)
             End If
