@@ -7,9 +7,6 @@ Public Class clsMain
 
 #Region " Main "
 
-
-#Region " Main "
-
     ''' <summary>
     ''' Entry point. Logs the start and end, and logs and shows any exception that escapes the main
     ''' form.
@@ -29,8 +26,6 @@ Public Class clsMain
             SystemError(clnm + "." + mtnm, ex)
         End Try
     End Sub
-
-#End Region
 
 #End Region
 

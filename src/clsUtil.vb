@@ -71,7 +71,6 @@ Public Class clsUtil
         Dim paraonly As String = ""
         Dim paraAdd As String
         Dim quoted As Boolean
-        Dim s As Boolean
         Dim i As Integer
         Dim str As String
 
@@ -94,7 +93,6 @@ Public Class clsUtil
         paraAdd = ""
         If paraonly <> "" Then
             quoted = False
-            s = False
             ' Rebuilds the arguments: quoted spans are copied as they are, each unquoted word is
             ' wrapped in quotes, and runs of spaces shrink to one. Example: a "b c" becomes "a" "b c".
             For i = 0 To paraonly.Length - 1

@@ -172,10 +172,6 @@ Public Class frmMain
                         mnuDelete.Items.Add("" & mnuDelete.Items.Count + 1 & ":" & colsite(1)(10)) '2010/04/24
                         mnuEdit.Items.Add("" & mnuEdit.Items.Count + 1 & ":" & colsite(1)(10)) '2010/04/24
 
-                        Dim strTitle As String = colsite(1)(1)
-                        If strTitle.Length > 100 Then
-                            strTitle = strTitle.Substring(0, 100) & "..."
-                        End If
                         If colsite(1)(18) <> "" Then
                             CType(mnuAuto.Items(mnuAuto.Items.Count - 1), ToolStripMenuItem).Checked = True
                         Else
@@ -190,13 +186,13 @@ Public Class frmMain
             If Not stIn Is Nothing Then stIn.Close()
             If colSiteList.Count <= 0 Then
                 mnuAuto.Items.Add("None")
-                CType(mnuAuto.Items(mnuAuto.Items.Count - 1), ToolStripMenuItem).Enabled = False
+                mnuAuto.Items(mnuAuto.Items.Count - 1).Enabled = False
                 mnuRename.Items.Add("None")
-                CType(mnuRename.Items(mnuRename.Items.Count - 1), ToolStripMenuItem).Enabled = False
+                mnuRename.Items(mnuRename.Items.Count - 1).Enabled = False
                 mnuDelete.Items.Add("None")
-                CType(mnuDelete.Items(mnuDelete.Items.Count - 1), ToolStripMenuItem).Enabled = False
+                mnuDelete.Items(mnuDelete.Items.Count - 1).Enabled = False
                 mnuEdit.Items.Add("None")
-                CType(mnuEdit.Items(mnuEdit.Items.Count - 1), ToolStripMenuItem).Enabled = False
+                mnuEdit.Items(mnuEdit.Items.Count - 1).Enabled = False
             End If
         End Try
     End Sub
@@ -239,7 +235,7 @@ Public Class frmMain
             If Not stIn Is Nothing Then stIn.Close()
             If colFcusList.Count <= 0 Then
                 mnuFocused.Items.Add("None")
-                CType(mnuFocused.Items(mnuFocused.Items.Count - 1), ToolStripMenuItem).Enabled = False
+                mnuFocused.Items(mnuFocused.Items.Count - 1).Enabled = False
             End If
         End Try
     End Sub
@@ -451,7 +447,7 @@ Public Class frmMain
 
                     stOut = New StreamWriter(clsMain.AppPath & "Dat\" & colSiteList(lngSelect)(1)(19), False)
                     Dim intInpt As Integer
-                    For intInpt = 1 To CInt(colSiteList(lngSelect).Count)
+                    For intInpt = 1 To colSiteList(lngSelect).Count
                         Dim rnd As System.Random = New System.Random(System.Environment.TickCount)   'ランダム数を発生させるためのシーズン用の関数
                         Dim nn As Integer = rnd.Next(10, 99)
                         Dim str As String = colSiteList(lngSelect)(intInpt)(6)
@@ -1270,11 +1266,11 @@ Public Class frmMain
     ''' <summary>
     ''' nicMain_Click、MenuInputWebForm_Click
     ''' </summary>
-    Private Sub nicMain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles nicMain.MouseClick
+    Private Sub nicMain_Click(ByVal sender As Object, ByVal e As MouseEventArgs) Handles nicMain.MouseClick
 
         Try
 
-            If CType(e, MouseEventArgs).Button = Windows.Forms.MouseButtons.Left Then
+            If e.Button = Windows.Forms.MouseButtons.Left Then
 
                 mnuWebFormInput_Click(Nothing, Nothing)
             End If

@@ -24,7 +24,6 @@ Module modSetForm
     Private colFormVal As New Collection    'フォーム値のコレクション
     Private colIeList As New Collection 'IE表示対象のコレクション
 
-    Private lngCount As Long = 0
     Private blnEndFlag As Boolean = False
     ''' <summary>
     ''' Top-level window handle passed as lParam to EnumChildWindows. It is read for the title and
@@ -127,8 +126,7 @@ Module modSetForm
                 EnumWindows(AddressOf EnumWindowsProc, 0)
 
             Else
-                Dim intFrmHwn As Integer = 0
-                intFrmHwn = GetForegroundWindow()
+                Dim intFrmHwn As Integer = GetForegroundWindow()
                 If Not intFrmHwn = 0 Then
                     ' On a change of foreground window, keep scanning it for a few calls: 10 if no
                     ' IE window has been seen yet, otherwise 5. Example: with LastIeHwnd set, the
@@ -171,15 +169,11 @@ Module modSetForm
 
         Try
 
-            Dim blnStdySw As Boolean = True
-
-            If blnStdySw Then
-                If Not IsWindowVisible(hWnd) = 0 Then
-                    BefoForeHwnd = hWnd
-                    'フレームのEnumChildWindowsを呼び出す
-                    Dim ret As Integer = EnumChildWindows(hWnd, AddressOf EnumChildWindowsProc, hWnd)
-                    If blnEndFlag Then Return 0
-                End If
+            If Not IsWindowVisible(hWnd) = 0 Then
+                BefoForeHwnd = hWnd
+                'フレームのEnumChildWindowsを呼び出す
+                EnumChildWindows(hWnd, AddressOf EnumChildWindowsProc, hWnd)
+                If blnEndFlag Then Return 0
             End If
 
         Catch ex As Exception
@@ -204,15 +198,13 @@ Module modSetForm
 
             'IE か
             Dim Byt(255) As Byte
-            Dim Ret As Integer
             Dim strIeFrm As String = ""
-            Dim strStr As String = ""
             intWinHandle = lParam
             ' ウィンドウのクラスとタイトルを取得し比較
-            Ret = GetClassName(hWnd, Byt, 255)
+            GetClassName(hWnd, Byt, 255)
             strIeFrm = StripNulls(Byt)
             If strIeFrm.ToLower = "internet explorer_server" Then
-                Ret = GetClassName(lParam, Byt, 255)
+                GetClassName(lParam, Byt, 255)
                 strIeFrm = StripNulls(Byt)
                 ' The top-level class must equal every IeFrame entry. An empty IeFrame lets any
                 ' frame class through.
@@ -232,7 +224,7 @@ Module modSetForm
                 Dim strTtl As String
                 Dim intTtlPst As Integer
 
-                Ret = SendMessage(intWinHandle, WM_GETTEXT, bytTtl.Length - 1, bytTtl)
+                SendMessage(intWinHandle, WM_GETTEXT, bytTtl.Length - 1, bytTtl)
                 strTtl = StripNulls(bytTtl)
                 blnIeRed = False
                 ' The title already carries IeAddTitle, written below once a round finishes.
@@ -387,7 +379,7 @@ Module modSetForm
                                             strMtcUrl = strMtcUrl.Substring(0, intFrmUrlDir + 1)
                                         End If
 
-                                        If ((strFrmUrl.IndexOf(strMtcUrl) = 0) Or (strMtcUrl.IndexOf(strFrmUrl) = 0)) AndAlso IsSameAuthority(strFrmUrl, CStr(colSiteList(i)(1)(1))) Then
+                                        If ((strFrmUrl.IndexOf(strMtcUrl) = 0) Or (strMtcUrl.IndexOf(strFrmUrl) = 0)) AndAlso IsSameAuthority(strFrmUrl, colSiteList(i)(1)(1)) Then
                                             If blnManu Then
                                                 colSysDat.Add("" & i)
                                             Else
@@ -447,7 +439,7 @@ Module modSetForm
                                             intSelHwnBak = hWnd
                                         End If
                                     Else    '該当するシステムが1つの場合
-                                        intSystm = CInt((Int(colSysDat(1))))
+                                        intSystm = Int(colSysDat(1))
                                     End If
 
                                     If intSystm >= 1 Then
@@ -515,7 +507,7 @@ Module modSetForm
                                     If blnIeRed = False And blnWebOk Then
                                         strTtl = StripNulls(bytTtl) & clsMain.IeAddTitle
                                         bytTtl = System.Text.Encoding.GetEncoding("SHIFT-JIS").GetBytes(strTtl & vbNullChar)
-                                        Ret = SendMessage(intWinHandle, WM_SETTEXT, Nothing, bytTtl)
+                                        SendMessage(intWinHandle, WM_SETTEXT, Nothing, bytTtl)
                                     End If
                                 End If
                             End If
@@ -944,9 +936,7 @@ Module modSetForm
 
             WriteTraceLog(funcnm, ex)
             If dsp Then
-                Dim strMessage As String
-                strMessage = "<System Error>" & vbCrLf & funcnm & " " & " " & vbCrLf & vbCrLf & ex.Message
-                MessageBox.Show(strMessage, clsMain.ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("<System Error>" & vbCrLf & funcnm & "  " & vbCrLf & vbCrLf & ex.Message, clsMain.ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         Catch ex2 As Exception
             'エラー処理中にエラーが発生しました
