@@ -131,31 +131,31 @@ Public Class frmMain
                                                 vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab, vbTab)
                             Dim param(19) As String
                             Dim intPsp As Integer
-                            param(0) = strBf1(0)                                'サイトURL
-                            param(1) = strBf1(1)                                'サイト名
-                            param(2) = strBf1(2)                                'Input Form
-                            param(3) = strBf1(3)                                'Form ID
-                            param(4) = strBf1(4)                                'Form Index
-                            param(5) = strBf1(5)                                'Element Index
+                            param(0) = strBf1(0)                                'Title
+                            param(1) = strBf1(1)                                'URL
+                            param(2) = strBf1(2)                                'Form
+                            param(3) = strBf1(3)                                'Tag
+                            param(4) = strBf1(4)                                'Type
+                            param(5) = strBf1(5)                                'Name
                             param(6) = clsCriptDes3.CryptDesStrs(strBf1(6), False, "YOUR_CRYPT_KEY")    'Value
                             intPsp = param(6).IndexOf(strPSep)
                             If 0 <= intPsp Then
                                 param(6) = param(6).Substring(intPsp + strPSep.Length)
                             End If
-                            param(7) = strBf1(7)                                'Type
-                            param(8) = strBf1(8)                                'Id
-                            param(9) = strBf1(9)                                'Name
-                            param(10) = strBf1(10)                              'Tag
-                            param(11) = strBf1(11)                              'Placeholder
-                            param(12) = strBf1(12)                              'Disabled
-                            param(13) = strBf1(13)                              'Readonly
-                            param(14) = strBf1(14)                              'Multiple
-                            param(15) = strBf1(15)                              'Size
-                            param(16) = strBf1(16)                              'Maxlength
-                            param(17) = strBf1(17)                              'Onfocus
-                            param(18) = strBf1(18)                              'F-Events
+                            param(7) = strBf1(7)                                'Checked
+                            param(8) = strBf1(8)                                '予約
+                            param(9) = strBf1(9)                                '予約
+                            param(10) = strBf1(10)                              'データ名
+                            param(11) = strBf1(11)                              '予約
+                            param(12) = strBf1(12)                              '予約
+                            param(13) = strBf1(13)                              '予約
+                            param(14) = strBf1(14)                              '予約
+                            param(15) = strBf1(15)                              'フォーム入力回数
+                            param(16) = strBf1(16)                              'Hit count
+                            param(17) = strBf1(17)                              '予約
+                            param(18) = strBf1(18)                              'Auto input
 
-                            param(19) = strBf1(19)                              '予約
+                            param(19) = strBf1(19)                              'Data file
 
                             colsite.Add(param)
                             Application.DoEvents()
