@@ -112,7 +112,7 @@ Partial Class frmMain
         '
         Me.mnuPswLock.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.mnuPswLock.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPswLockEna, Me.mnuPswLockOne, Me.mnuPswLockDis})
-        Me.mnuPswLock.Name = "mnuAuto"
+        Me.mnuPswLock.Name = "mnuPswLock"
         Me.mnuPswLock.OwnerItem = Me.mnuPassword
         Me.mnuPswLock.ShowCheckMargin = True
         Me.mnuPswLock.ShowImageMargin = False
@@ -159,7 +159,7 @@ Partial Class frmMain
         'mnuFocused
         '
         Me.mnuFocused.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.mnuFocused.Name = "mnuRename"
+        Me.mnuFocused.Name = "mnuFocused"
         Me.mnuFocused.OwnerItem = Me.mnuInputFocused
         Me.mnuFocused.ShowImageMargin = False
         Me.mnuFocused.Size = New System.Drawing.Size(36, 4)
@@ -187,7 +187,7 @@ Partial Class frmMain
         'mnuDelete
         '
         Me.mnuDelete.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.mnuDelete.Name = "mnuRename"
+        Me.mnuDelete.Name = "mnuDelete"
         Me.mnuDelete.OwnerItem = Me.mnuDeleteTitle
         Me.mnuDelete.ShowImageMargin = False
         Me.mnuDelete.Size = New System.Drawing.Size(36, 4)
@@ -219,7 +219,7 @@ Partial Class frmMain
         'mnuEdit
         '
         Me.mnuEdit.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.mnuEdit.Name = "mnuRename"
+        Me.mnuEdit.Name = "mnuEdit"
         Me.mnuEdit.OwnerItem = Me.mnuEditSavedData
         Me.mnuEdit.ShowImageMargin = False
         Me.mnuEdit.Size = New System.Drawing.Size(128, 26)
